@@ -67,6 +67,7 @@ Public Class HMRCPostTest
     End Function
 
     Private Sub HMRCPostTest_Load(sender As Object, e As EventArgs) Handles Me.Load
+        NoProxyChk.Checked = True
         PCProxyTxt.Text = DefaultProxys.GetProxyServerName()
         PCProxyPortTxt.Text = DefaultProxys.GetProxyServerPort()
         ' The PC proxy option stays disabled when DefaultProxys returns both of these placeholder
@@ -87,15 +88,15 @@ Public Class HMRCPostTest
     End Sub
 
     Private Sub MTDBtn_Click(sender As Object, e As EventArgs) Handles MTDBtn.Click
-        PostToSite("https://api.service.hmrc.gov.uk", "", 3, ServerTypeEnum.MTD)
+        PostToSite(If(ConfigurationManager.AppSettings("MTDServer"), "https://api.service.hmrc.gov.uk"), "", 3, ServerTypeEnum.MTD)
     End Sub
 
     Private Sub HMRCLiveBtn_Click(sender As Object, e As EventArgs) Handles HMRCLiveBtn.Click
-        PostToSite("https://transaction-engine.tax.service.gov.uk/submission", fileProperty, 5, ServerTypeEnum.HMRC)
+        PostToSite(If(ConfigurationManager.AppSettings("HMRCLiveServer"), "https://transaction-engine.tax.service.gov.uk/submission"), fileProperty, 5, ServerTypeEnum.HMRC)
     End Sub
 
     Private Sub HMRCTestBtn_Click(sender As Object, e As EventArgs) Handles HMRCTestBtn.Click
-        PostToSite("https://test-transaction-engine.tax.service.gov.uk/submission", fileProperty, 7, ServerTypeEnum.HMRC)
+        PostToSite(If(ConfigurationManager.AppSettings("HMRCTestServer"), "https://test-transaction-engine.tax.service.gov.uk/submission"), fileProperty, 7, ServerTypeEnum.HMRC)
     End Sub
 
     Private Sub ExitBtn_Click(sender As Object, e As EventArgs) Handles ExitBtn.Click
