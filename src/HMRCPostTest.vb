@@ -225,13 +225,13 @@ Public Class HMRCPostTest
         If PerformExtraChe = True Then
             Select Case ServTyp
                 Case ServerTypeEnum.Lic
-                    myRec = IsInvalidLicXML(myString)
+                    myRec = IsValidLicXML(myString)
                     ' LicSuc records a pass so the alternate licensing server is skipped.
                     If myRec = True Then LicSuc = True
                 Case ServerTypeEnum.MTD
-                    myRec = IsInvalidMTD(Resp, myString)
+                    myRec = IsValidMTD(Resp, myString)
                 Case Else
-                    myRec = IsInvalidCredXML(myString)
+                    myRec = IsValidCredXML(myString)
             End Select
         End If
 
@@ -351,7 +351,7 @@ Public Class HMRCPostTest
 
     End Sub
 
-    Private Function IsInvalidLicXML(ByVal s As String) As Boolean
+    Private Function IsValidLicXML(ByVal s As String) As Boolean
 
         '       Input Param holds the XML response text
         Dim result As Boolean = False
@@ -381,7 +381,7 @@ Public Class HMRCPostTest
 
     End Function
 
-    Private Function IsInvalidCredXML(ByVal s As String) As Boolean
+    Private Function IsValidCredXML(ByVal s As String) As Boolean
 
         Dim result As Boolean = False
 
@@ -413,11 +413,7 @@ Public Class HMRCPostTest
 
     End Function
 
-    ''' <summary>
-    ''' Despite the names, the IsInvalid functions return True when the expected reply arrived and
-    ''' the test passed.
-    ''' </summary>
-    Private Function IsInvalidMTD(ByVal Resp As HttpWebResponse, ByVal s As String) As Boolean         'As an unauthorised call we are expecting a body not found result (no results just empty place holder)
+    Private Function IsValidMTD(ByVal Resp As HttpWebResponse, ByVal s As String) As Boolean         'As an unauthorised call we are expecting a body not found result (no results just empty place holder)
 
         Dim result As Boolean = False
 
