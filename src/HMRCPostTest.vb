@@ -78,7 +78,7 @@ Public Class HMRCPostTest
     End Sub
 
     Private Sub VELROLIXPrimaryBtn_Click(sender As Object, e As EventArgs) Handles VELROLIXPrimaryBtn.Click
-        ' LicSuc is set by winh_onResponseFinished. The alternate server is tried only if the
+        ' LicSuc is set by onResponseFinished. The alternate server is tried only if the
         ' primary is blank or did not pass.
         LicSuc = False
         If LicServer <> "" Then PostToSite(LicServer, licenseDummy, 1, ServerTypeEnum.Lic)
@@ -164,7 +164,7 @@ Public Class HMRCPostTest
                 sw.Close()
 
                 Dim httpRes As HttpWebResponse = DirectCast(httpReq.GetResponse(), HttpWebResponse)
-                winh_onResponseFinished(httpRes, True, ST)
+                onResponseFinished(httpRes, True, ST)
 
             Catch ex As WebException
 
@@ -172,7 +172,7 @@ Public Class HMRCPostTest
                 ' checked. The MTD test depends on this, because its expected answer is a 404.
                 Dim httpResp As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
                 If httpResp IsNot Nothing Then
-                    winh_onResponseFinished(httpResp, True, ST)
+                    onResponseFinished(httpResp, True, ST)
                 Else
 
                     ' No response at all means the connection itself failed, so the button turns
@@ -195,7 +195,7 @@ Public Class HMRCPostTest
 
     End Sub
 
-    Private Sub winh_onResponseFinished(ByVal Resp As HttpWebResponse, ByVal PerformExtraChe As Boolean, ByVal ServTyp As ServerTypeEnum)
+    Private Sub onResponseFinished(ByVal Resp As HttpWebResponse, ByVal PerformExtraCheck As Boolean, ByVal ServTyp As ServerTypeEnum)
 
         Dim strReader As New StreamReader(Resp.GetResponseStream())
         Dim myString As String = strReader.ReadToEnd()
@@ -222,7 +222,7 @@ Public Class HMRCPostTest
         End If
 
         Dim myRec As Boolean = True
-        If PerformExtraChe = True Then
+        If PerformExtraCheck = True Then
             Select Case ServTyp
                 Case ServerTypeEnum.Lic
                     myRec = IsValidLicXML(myString)
