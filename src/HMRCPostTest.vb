@@ -22,8 +22,8 @@ Public Class HMRCPostTest
     Public LicSuc As Boolean
 #End Region
 
-#Region "XML Pulls from Embeded Resources"      'filePropety extracts (Dumy) XML file from embedded resource (intended for testing support)
-    Private ReadOnly Property fileProperty() As String
+#Region "XML Pulls from Embeded Resources"      'submissionDummy extracts (Dummy) XML file from embedded resource (intended for testing support)
+    Private ReadOnly Property submissionDummy() As String
         Get
             Dim xDoc As New XmlDocument
             Dim thisAssemblyName = Assembly.GetExecutingAssembly.GetName.Name
@@ -92,11 +92,11 @@ Public Class HMRCPostTest
     End Sub
 
     Private Sub HMRCLiveBtn_Click(sender As Object, e As EventArgs) Handles HMRCLiveBtn.Click
-        PostToSite(If(ConfigurationManager.AppSettings("HMRCLiveServer"), "https://transaction-engine.tax.service.gov.uk/submission"), fileProperty, 5, ServerTypeEnum.HMRC)
+        PostToSite(If(ConfigurationManager.AppSettings("HMRCLiveServer"), "https://transaction-engine.tax.service.gov.uk/submission"), submissionDummy, 5, ServerTypeEnum.HMRC)
     End Sub
 
     Private Sub HMRCTestBtn_Click(sender As Object, e As EventArgs) Handles HMRCTestBtn.Click
-        PostToSite(If(ConfigurationManager.AppSettings("HMRCTestServer"), "https://test-transaction-engine.tax.service.gov.uk/submission"), fileProperty, 7, ServerTypeEnum.HMRC)
+        PostToSite(If(ConfigurationManager.AppSettings("HMRCTestServer"), "https://test-transaction-engine.tax.service.gov.uk/submission"), submissionDummy, 7, ServerTypeEnum.HMRC)
     End Sub
 
     Private Sub ExitBtn_Click(sender As Object, e As EventArgs) Handles ExitBtn.Click
