@@ -43,7 +43,7 @@ Partial Class HMRCPostTest
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.NoProxyChk = New System.Windows.Forms.CheckBox()
-        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        Me.ResultTxt = New System.Windows.Forms.TextBox()
         Me.responseLbl = New System.Windows.Forms.Label()
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
@@ -240,14 +240,14 @@ Partial Class HMRCPostTest
         Me.NoProxyChk.Text = "No Proxy Settings"
         Me.NoProxyChk.UseVisualStyleBackColor = True
         '
-        'TextBox1
+        'ResultTxt
         '
-        Me.TextBox1.Location = New System.Drawing.Point(12, 2)
-        Me.TextBox1.Multiline = True
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(19, 21)
-        Me.TextBox1.TabIndex = 0
-        Me.TextBox1.Visible = False
+        Me.ResultTxt.Location = New System.Drawing.Point(12, 2)
+        Me.ResultTxt.Multiline = True
+        Me.ResultTxt.Name = "ResultTxt"
+        Me.ResultTxt.Size = New System.Drawing.Size(19, 21)
+        Me.ResultTxt.TabIndex = 0
+        Me.ResultTxt.Visible = False
         '
         'responseLbl
         '
@@ -267,7 +267,7 @@ Partial Class HMRCPostTest
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(522, 505)
         Me.Controls.Add(Me.responseLbl)
-        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.ResultTxt)
         Me.Controls.Add(Me.NoProxyChk)
         Me.Controls.Add(Me.GroupBox4)
         Me.Controls.Add(Me.GroupBox3)
@@ -311,6 +311,6 @@ Partial Class HMRCPostTest
     Friend WithEvents AppProxyChk As CheckBox
     Friend WithEvents PCProxyChk As CheckBox
     Friend WithEvents NoProxyChk As CheckBox
-    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents ResultTxt As TextBox
     Friend WithEvents responseLbl As Label
 End Class

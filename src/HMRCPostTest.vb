@@ -178,7 +178,7 @@ Public Class HMRCPostTest
                     ' No response at all means the connection itself failed, so the button turns
                     ' red.
                     ResultsLst.Items.Add("Failed: " & ex.Message)
-                    TextBox1.Text = ""
+                    ResultTxt.Text = ""
                     myControlColour(1)
                 End If
             End Try
@@ -205,19 +205,19 @@ Public Class HMRCPostTest
         ' that myControlColour reads.
         Dim myPointer As Integer = InStr(myString, "<ResponseEndPoint")
 
-        ' TextBox1 is hidden and only holds the text written to the results log.
-        TextBox1.Text = myString
+        ' ResultTxt is hidden and only holds the text written to the results log.
+        ResultTxt.Text = myString
         If myPointer > 0 Then
             ' Pulls out the text of the ResponseEndPoint element. For example,
             ' "ResponseEndPoint>abc</..." has ">" at 17 and "<" at 21, so myEnd = 21 - 17 - 1 = 3
             ' and Mid returns "abc". If no tag or no text is found, the whole body is kept.
-            TextBox1.Text = Mid$(myString, myPointer + 1)
-            myPointer = InStr(TextBox1.Text, ">")
+            ResultTxt.Text = Mid$(myString, myPointer + 1)
+            myPointer = InStr(ResultTxt.Text, ">")
             If myPointer > 0 Then
-                Dim myEnd As Integer = InStr(TextBox1.Text, "<")
+                Dim myEnd As Integer = InStr(ResultTxt.Text, "<")
                 If myEnd > myPointer Then myEnd = myEnd - myPointer - 1
-                Dim myresult As String = Mid$(TextBox1.Text, myPointer + 1, myEnd)
-                If myresult > "" Then TextBox1.Text = myresult
+                Dim myresult As String = Mid$(ResultTxt.Text, myPointer + 1, myEnd)
+                If myresult > "" Then ResultTxt.Text = myresult
             End If
         End If
 
@@ -239,12 +239,12 @@ Public Class HMRCPostTest
             If ServTyp = ServerTypeEnum.MTD Then
                 ResultsLst.Items.Add("Success")
             Else
-                ResultsLst.Items.Add("Success: " & TextBox1.Text)
+                ResultsLst.Items.Add("Success: " & ResultTxt.Text)
             End If
             myControlColour(0)
         Else
 
-            ResultsLst.Items.Add("Failure: " & TextBox1.Text)
+            ResultsLst.Items.Add("Failure: " & ResultTxt.Text)
             myControlColour(1)
 
         End If
